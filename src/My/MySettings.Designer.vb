@@ -43,3 +43,18 @@ Namespace My
         End Property
     End Class
 End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.CreateGUPpolicy.My.MySettings
+            Get
+                Return Global.CreateGUPpolicy.My.MySettings.Default
+            End Get
+        End Property
+
+    End Module
+
+End Namespace
