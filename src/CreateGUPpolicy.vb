@@ -468,7 +468,7 @@ next_temp_check:
                             Call GetSubnetText(LineString, ClientSubnet, GupSubnet)
                             If CheckIP(ClientSubnet) = True And CheckIP(GupSubnet) = True Then
                                 If ExplicitBySubnet Then
-                                    AddPolicyLine("        <ExplicitGupEntry ClientSubnet=""" & ClientSubnet & """ GupMappingType="" GUP_SUBNET"" GupMappingValue=""" & GupSubnet & """ _d=""false"" _i=""" & genHex(16) & """ _t=""" & mTime & """ _v=""5""/>")
+                                    AddPolicyLine("        <ExplicitGupEntry ClientSubnet=""" & ClientSubnet & """ GupMappingType=""GUP_SUBNET"" GupMappingValue=""" & GupSubnet & """ _d=""false"" _i=""" & genHex(16) & """ _t=""" & mTime & """ _v=""5""/>")
                                 Else
                                     AddPolicyLine("        <ExplicitGupEntry ClientSubnet=""" & ClientSubnet & """ GupMappingType=""GUP_IPADDRESS"" Port=""2967"" GupMappingValue=""" & GupSubnet & """ _d=""false"" _i=""" & genHex(16) & """ _t=""" & mTime & """ _v=""6""/>")
                                 End If
