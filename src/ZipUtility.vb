@@ -13,21 +13,30 @@ Public Class ZipUtility
     Public Shared Function Compress(ByVal FileNames() As String, ByVal ZipFileName As String) As Boolean
         If System.IO.File.Exists(ZipFileName) Then My.Computer.FileSystem.DeleteFile(ZipFileName)
 
+        Dim zStream As ZipOutputStream = Nothing
+        Dim fis As FileInputStream = Nothing
         Try
 
-            Dim zStream As ZipOutputStream = New ZipOutputStream(New FileOutputStream(ZipFileName))
+            zStream = New ZipOutputStream(New FileOutputStream(ZipFileName))
             Dim zEntry As ZipEntry
+            Dim EntryNames As New System.Collections.Generic.HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
             ' J# streams read and write SByte arrays, matching Java's signed byte.
             Dim buf(1023) As SByte
             For Each f As String In FileNames
                 ' Missing files are skipped silently, and True is still returned.
                 If System.IO.File.Exists(f) Then
-                    ' Only the file name is stored, so folders are dropped and two inputs with the
-                    ' same name give the same entry name.
-                    zEntry = New ZipEntry(New System.IO.FileInfo(f).Name)
+                    ' Only the file name is stored, so folders are dropped; a name already taken gets
+                    ' a number, as in "x (2).txt".
+                    Dim EntryName As String = New System.IO.FileInfo(f).Name
+                    Dim n As Integer = 1
+                    While Not EntryNames.Add(EntryName)
+                        n = n + 1
+                        EntryName = System.IO.Path.GetFileNameWithoutExtension(f) + " (" + CStr(n) + ")" + System.IO.Path.GetExtension(f)
+                    End While
+                    zEntry = New ZipEntry(EntryName)
                     zEntry.setMethod(ZipEntry.DEFLATED)
                     zStream.putNextEntry(zEntry)
-                    Dim fis As New FileInputStream(f)
+                    fis = New FileInputStream(f)
                     Dim len As Integer = 0
                     len = fis.read(buf, 0, buf.Length)
                     While len > 0
@@ -41,6 +50,10 @@ Public Class ZipUtility
             zStream.close()
             Return True
         Catch ex As Exception
+            ' Closes what is open and removes the unfinished zip.
+            If fis IsNot Nothing Then fis.close()
+            If zStream IsNot Nothing Then zStream.close()
+            If System.IO.File.Exists(ZipFileName) Then My.Computer.FileSystem.DeleteFile(ZipFileName)
             Throw ex
         End Try
     End Function
@@ -54,10 +67,13 @@ Public Class ZipUtility
     Public Shared Function Uncompress(ByVal strZipFileName As String, ByVal strLocation As String) As Boolean
 
 
+        Dim FilStreamOpen As FileInputStream = Nothing
+        Dim ZpStream As ZipInputStream = Nothing
+        Dim FilStreamOut As FileOutputStream = Nothing
         Try
             Dim bCreateFileSuccess As Boolean
-            Dim FilStreamOpen As New FileInputStream(strZipFileName)
-            Dim ZpStream As New ZipInputStream(FilStreamOpen)
+            FilStreamOpen = New FileInputStream(strZipFileName)
+            ZpStream = New ZipInputStream(FilStreamOpen)
             bCreateFileSuccess = True
 
             Dim btBuf(1024) As SByte
@@ -79,8 +95,9 @@ Public Class ZipUtility
                         Throw New System.IO.IOException("Invalid entry path: " + entry.getName())
                     End If
                     ' The entry name is appended directly, so strLocation must end with its own
-                    ' separator.
-                    Dim FilStreamOut As New FileOutputStream(strLocation.Replace("\", "/") + entry.getName())
+                    ' separator. The entry's folder is made when the archive holds no entry for it.
+                    My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(strLocation.Replace("\", "/") + entry.getName())))
+                    FilStreamOut = New FileOutputStream(strLocation.Replace("\", "/") + entry.getName())
                     Do
                         ' read returns -1 at the end of the current entry, not at the end of the
                         ' archive.
@@ -101,6 +118,9 @@ Public Class ZipUtility
             ' This is always True, because failures surface as exceptions.
             Return bCreateFileSuccess
         Catch ex As Exception
+            If FilStreamOut IsNot Nothing Then FilStreamOut.close()
+            If ZpStream IsNot Nothing Then ZpStream.close()
+            If FilStreamOpen IsNot Nothing Then FilStreamOpen.close()
             Throw New Exception(ex.Message)
         End Try
 
