@@ -321,7 +321,7 @@ Public Class CreateGUPpolicy
     End Sub
 
     Private Function GetTemplateFile(ByVal TemplateFile As String) As Boolean
-        Dim PolicyObj As System.IO.StreamReader
+        Dim PolicyObj As System.IO.StreamReader = Nothing
         Dim LineString As String
         Dim FoundContentSource As Boolean
 
@@ -353,6 +353,7 @@ Public Class CreateGUPpolicy
             End While
             PolicyObj.Close()
         Catch
+            If PolicyObj IsNot Nothing Then PolicyObj.Close()
             MsgBox("Unknown error.  Cannot create policy file.", MsgBoxStyle.Critical)
             Return False
         End Try
@@ -438,7 +439,7 @@ next_temp_check:
         Dim GupSubnet As String
         Dim LineString As String
         Dim x As Integer
-        Dim PolicyObj As System.IO.StreamReader
+        Dim PolicyObj As System.IO.StreamReader = Nothing
 
         ClientSubnet = ""
         GupSubnet = ""
@@ -504,6 +505,7 @@ next_temp_check:
             End If
             PolicyObj.Close()
         Catch
+            If PolicyObj IsNot Nothing Then PolicyObj.Close()
             Return False
         End Try
 
