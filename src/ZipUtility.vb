@@ -1,7 +1,6 @@
 Imports System
 Imports java.io
 Imports java.util.zip
-Imports vjslib
 Public Class ZipUtility
 
     ''' <summary>
@@ -71,10 +70,8 @@ Public Class ZipUtility
         Dim ZpStream As ZipInputStream = Nothing
         Dim FilStreamOut As FileOutputStream = Nothing
         Try
-            Dim bCreateFileSuccess As Boolean
             FilStreamOpen = New FileInputStream(strZipFileName)
             ZpStream = New ZipInputStream(FilStreamOpen)
-            bCreateFileSuccess = True
 
             Dim btBuf(1024) As SByte
 
@@ -115,8 +112,8 @@ Public Class ZipUtility
 
             ZpStream.close()
             FilStreamOpen.close()
-            ' This is always True, because failures surface as exceptions.
-            Return bCreateFileSuccess
+            ' Failures surface as exceptions.
+            Return True
         Catch ex As Exception
             If FilStreamOut IsNot Nothing Then FilStreamOut.close()
             If ZpStream IsNot Nothing Then ZpStream.close()
