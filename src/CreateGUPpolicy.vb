@@ -58,7 +58,7 @@ Public Class CreateGUPpolicy
                 Exit Sub
             End If
 
-            ' The template buffer is reset on every run for the same reason.
+            ' Form fields persist between clicks, so the template buffer is reset on every run too.
             TemplateLineNum = 0
             TemplateMaxLineNum = 100
             ReDim TemplateXML(TemplateMaxLineNum)
@@ -131,12 +131,8 @@ Public Class CreateGUPpolicy
     ''' </summary>
     Private Function genHex(ByVal num As Integer) As String
         Dim hexstring As String = ""
-        Dim v1 As Object
-        Dim v2 As Object
         For i As Integer = 1 To num
-            v1 = randObj.Next(0, 16)
-            v2 = randObj.Next(0, 16)
-            hexstring += Hex(v1) & Hex(v2)
+            hexstring += Hex(randObj.Next(0, 16)) & Hex(randObj.Next(0, 16))
         Next
         If Len(hexstring) > num * 2 Then
             hexstring = Strings.Left(hexstring, num * 2)
@@ -145,11 +141,11 @@ Public Class CreateGUPpolicy
     End Function
 
     Private Function GetTime() As String
-        Dim DateAndTime As Date = "01/01/1970"
+        Dim Epoch As Date = "01/01/1970"
         Dim CurrentDateTime As DateTime = DateTime.UtcNow
         ' Milliseconds since 1970-01-01 UTC at whole-second resolution. For example, 1,000,000,000
         ' s gives "1000000000000".
-        GetTime = (DateDiff(DateInterval.Second, DateAndTime, CurrentDateTime) * 1000).ToString()
+        GetTime = (DateDiff(DateInterval.Second, Epoch, CurrentDateTime) * 1000).ToString()
     End Function
 
     ''' <summary>
@@ -439,13 +435,13 @@ next_temp_check:
         Dim GupSubnet As String
         Dim LineString As String
         Dim x As Integer
-        Dim PolicyObj As System.IO.StreamReader = Nothing
+        Dim CSVObj As System.IO.StreamReader = Nothing
 
         ClientSubnet = ""
         GupSubnet = ""
         x = 0
         Try
-            PolicyObj = System.IO.File.OpenText(CSVFile)
+            CSVObj = System.IO.File.OpenText(CSVFile)
 
             ' The wrapper is written even when no line is valid, which yields an empty mapping or
             ' rule set.
@@ -457,11 +453,11 @@ next_temp_check:
                 AddPolicyLine("          <IPAddressesHostNames _d=""false"" _i=""" & genHex(16) & """ _t=""" & mTime & """ _v=""7"">")
             End If
 
-            While PolicyObj.Peek() >= 0
+            While CSVObj.Peek() >= 0
                 ' Counts every physical line, blank and "#" lines included, so the reported line
                 ' number matches the file.
                 x = x + 1
-                LineString = Trim(PolicyObj.ReadLine())
+                LineString = Trim(CSVObj.ReadLine())
                 If LineString <> "" Then       'Skips blank lines and lines beginning with "#".
                     If Not LineString(0) = "#" Then
 
@@ -503,9 +499,9 @@ next_temp_check:
                 AddPolicyLine("        </GupRuleSet>")
                 AddPolicyLine("      </GupRuleSets>")
             End If
-            PolicyObj.Close()
+            CSVObj.Close()
         Catch
-            If PolicyObj IsNot Nothing Then PolicyObj.Close()
+            If CSVObj IsNot Nothing Then CSVObj.Close()
             Return False
         End Try
 
@@ -571,7 +567,7 @@ next_temp_check:
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         Using ofd As New OpenFileDialog()
             If ofd.ShowDialog() <> DialogResult.OK Then Exit Sub
-            txtCSVPath.Text = ofd.FileName.ToString
+            txtCSVPath.Text = ofd.FileName
         End Using
     End Sub
 
@@ -586,7 +582,7 @@ next_temp_check:
     Private Sub cmdBrowseTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseTemplate.Click
         Using ofd As New OpenFileDialog()
             If ofd.ShowDialog() <> DialogResult.OK Then Exit Sub
-            txtTemplate.Text = ofd.FileName.ToString
+            txtTemplate.Text = ofd.FileName
         End Using
     End Sub
 
