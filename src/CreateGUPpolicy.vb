@@ -157,10 +157,10 @@ Public Class CreateGUPpolicy
         GUPSubnet = ""
 
         If InStr(sText, ",") > 0 Then
-            Dim myString() As String = sText.Split(New Char() {","c})
-            If myString.Length = 2 Then
-                ClientSubnet = Trim(myString(0))
-                GUPSubnet = Trim(myString(1))
+            Dim Parts() As String = sText.Split(New Char() {","c})
+            If Parts.Length = 2 Then
+                ClientSubnet = Trim(Parts(0))
+                GUPSubnet = Trim(Parts(1))
             End If
         End If
     End Sub
@@ -179,12 +179,12 @@ Public Class CreateGUPpolicy
     Private Function CheckIP(ByVal IPAddress As String) As Boolean
 
         If InStr(IPAddress, ".") > 0 Then
-            Dim myString() As String = IPAddress.Split(New Char() {"."c})
-            If myString.Length = 4 Then
+            Dim Octets() As String = IPAddress.Split(New Char() {"."c})
+            If Octets.Length = 4 Then
                 Dim x As Integer
                 For x = 0 To 3
-                    If IsNumeric(myString(x)) Then
-                        If CInt(myString(x)) >= 0 And CInt(myString(x)) <= 255 Then
+                    If IsNumeric(Octets(x)) Then
+                        If CInt(Octets(x)) >= 0 And CInt(Octets(x)) <= 255 Then
                             'Good!
                         Else
                             CheckIP = False
@@ -301,11 +301,11 @@ Public Class CreateGUPpolicy
             ' and BuildFooter keep or drop whole entries by substring match, so tags packed onto
             ' one line would otherwise be kept or dropped together. Any text before the first "<"
             ' becomes an entry of its own, which may be blank.
-            Dim myString1() As String = MyString.Split(New Char() {"<"c})
-            If myString1.Length > 2 Then
-                Call AddTemplateLine(myString1(0))
-                For x = 1 To myString1.Length - 1
-                    Call AddTemplateLine("<" + myString1(x))
+            Dim Parts() As String = MyString.Split(New Char() {"<"c})
+            If Parts.Length > 2 Then
+                Call AddTemplateLine(Parts(0))
+                For x = 1 To Parts.Length - 1
+                    Call AddTemplateLine("<" + Parts(x))
                 Next
             Else
                 Call AddTemplateLine(MyString)
