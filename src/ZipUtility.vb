@@ -88,13 +88,14 @@ Public Class ZipUtility
                         My.Computer.FileSystem.CreateDirectory(strLocation + entry.getName())
                     End If
                 Else
-                    If Not IsInsideLocation(strLocation, strLocation.Replace("\", "/") + entry.getName()) Then
+                    Dim strEntryPath As String = strLocation.Replace("\", "/") + entry.getName()
+                    If Not IsInsideLocation(strLocation, strEntryPath) Then
                         Throw New System.IO.IOException("Invalid entry path: " + entry.getName())
                     End If
                     ' The entry name is appended directly, so strLocation must end with its own
                     ' separator. The entry's folder is made when the archive holds no entry for it.
-                    My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(strLocation.Replace("\", "/") + entry.getName())))
-                    FilStreamOut = New FileOutputStream(strLocation.Replace("\", "/") + entry.getName())
+                    My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(strEntryPath)))
+                    FilStreamOut = New FileOutputStream(strEntryPath)
                     Do
                         ' read returns -1 at the end of the current entry, not at the end of the
                         ' archive.
